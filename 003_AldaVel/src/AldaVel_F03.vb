@@ -200,7 +200,7 @@ Partial Public Class AldaVel_F03
                         'データが存在しないポイントを保持しておく
                         cprsPointInValueList.Add(New PointInValueTable(i, j))
                     Else
-                        cprsValue(i, j + 1) = System.Math.Round(cprsYvalue, PUstNumberDecimalPlace)
+                        cprsValue(i, j + 1) = System.Math.Round(cprsYvalue, CInt(PUstNumberDecimalPlace))
 
                         If PUblIsLogarithmic Then 'Y軸がログスケールの場合
                             'Y値が１以下の場合
@@ -410,8 +410,8 @@ Partial Public Class AldaVel_F03
                         Dim cardblX(PUlsF03MarkXY(intI).Count - 1) As Double
                         Dim cardblY(PUlsF03MarkXY(intI).Count - 1) As Double
                         For cintRow = 0 To PUlsF03MarkXY(intI).Count - 1
-                            cardblX(cintRow) = PUlsF03MarkXY(intI).Item(cintRow).Item(0)
-                            cardblY(cintRow) = PUlsF03MarkXY(intI).Item(cintRow).Item(1)
+                            cardblX(cintRow) = PUlsF03MarkXY(intI)(cintRow)(0)
+                            cardblY(cintRow) = PUlsF03MarkXY(intI)(cintRow)(1)
                         Next
                         cprsChart.SeriesCollection.NewSeries()
                         With cprsChart.SeriesCollection(cprsChart.SeriesCollection.count)
@@ -573,7 +573,7 @@ Partial Public Class AldaVel_F03
                     cprsSb.Append(cprsCsvSeparator)
                     cprsSb.Append(PUlsF03LineXY(i)(j)(0).ToString)          'X軸
                     cprsSb.Append(cprsCsvSeparator)
-                    cdblValue = System.Math.Round(PUlsF03LineXY(i)(j)(1), PUstNumberDecimalPlace)
+                    cdblValue = System.Math.Round(PUlsF03LineXY(i)(j)(1), CInt(PUstNumberDecimalPlace))
                     ' The value is rounded, then padded to a fixed number of decimals. For
                     ' example, 3 places gives the format "0.000".
                     cprsSb.Append(Format(cdblValue, "0." + New String("0"c, PUstNumberDecimalPlace)))    'Y軸

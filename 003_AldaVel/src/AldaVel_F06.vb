@@ -65,7 +65,7 @@ Public Class AldaVel_F06
             End If
         Catch ex As Exception
             '例外をログ出力
-            Call AldaVel_M01.PUF_ShowMessage(P_MSGID:="E001", P_PLACE:=ex.Message)
+            Call AldaVel_M01.PUF_ShowMessage(astMessageID:="E001", astMessage:=ex.Message)
         Finally
             comm_c01 = Nothing
         End Try
@@ -115,7 +115,7 @@ Public Class AldaVel_F06
                 ' below.
                 obj = de.NativeObject
             Catch ex As Exception
-                Call AldaVel_M01.PUF_ShowMessage(P_MSGID:="E001", P_PLACE:=ex.Message)
+                Call AldaVel_M01.PUF_ShowMessage(astMessageID:="E001", astMessage:=ex.Message)
                 txtUserID.Focus()
                 Return
             End Try
@@ -136,7 +136,7 @@ Public Class AldaVel_F06
 
         Catch ex As Exception
             '例外をログ出力
-            Call AldaVel_M01.PUF_ShowMessage(P_MSGID:="E001", P_PLACE:=ex.Message)
+            Call AldaVel_M01.PUF_ShowMessage(astMessageID:="E001", astMessage:=ex.Message)
         Finally
             comm_c01 = Nothing
         End Try

@@ -1,0 +1,4 @@
+Module AldaVel_M02
+    Sub Main()
+    End Sub
+End Module
