@@ -1,0 +1,46 @@
+''' <summary>
+''' Test helpers. A modal form or message box runs its own message loop, so a timer started before
+''' the call finds the open form there and acts on it.
+''' </summary>
+Friend Module UI
+
+    Public Sub OnForm(Of T As Form)(act As Action(Of T), Optional typeName As String = Nothing)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If TypeOf f Is T AndAlso f.Visible AndAlso (typeName Is Nothing OrElse f.GetType().Name = typeName) Then
+                        timer.Stop()
+                        act(CType(f, T))
+                        Return
+                    End If
+                Next
+            End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box with its button of that text; seen gets its title and text.
+    ''' </summary>
+    Public Sub OnMessage(seen As List(Of String), Optional button As String = "OK")
+        OnForm(Of Form)(
+            Sub(box)
+                seen.Add(box.Text)
+                seen.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                box.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+            End Sub, "MessageBoxForm")
+    End Sub
+
+    ''' <summary>
+    ''' Runs the program's Sub Main and cancels its login: the masters and settings stay loaded.
+    ''' </summary>
+    Public Sub StartAndCancelLogin(Optional atLogin As Action(Of AldaVel_F06) = Nothing)
+        OnForm(Of AldaVel_F06)(
+            Sub(f)
+                If atLogin IsNot Nothing Then atLogin(f)
+                f.btnCancel.PerformClick()
+            End Sub)
+        AldaVel_M02.Main()
+    End Sub
+
+End Module
