@@ -4,7 +4,7 @@
 ''' </summary>
 Friend Module UI
 
-    Public Sub OnForm(Of T As Form)(act As Action(Of T), Optional typeName As String = Nothing)
+    Public Function OnForm(Of T As Form)(act As Action(Of T), Optional typeName As String = Nothing) As Timer
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
@@ -17,19 +17,20 @@ Friend Module UI
                 Next
             End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     ''' <summary>
     ''' Answers the next message box with its button of that text; seen gets its title and text.
     ''' </summary>
-    Public Sub OnMessage(seen As List(Of String), Optional button As String = "OK")
-        OnForm(Of Form)(
+    Public Function OnMessage(seen As List(Of String), Optional button As String = "OK") As Timer
+        Return OnForm(Of Form)(
             Sub(box)
                 seen.Add(box.Text)
                 seen.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
                 box.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
             End Sub, "MessageBoxForm")
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Runs the program's Sub Main and cancels its login: the masters and settings stay loaded.
