@@ -2,23 +2,6 @@ Imports Microsoft.Win32
 
 Public Class MainWindowTests
 
-    ''' <summary>
-    ''' Starts the program up to the login (cancelled), then opens a new main window in English.
-    ''' </summary>
-    Private Shared Function OpenMainWindow() As AldaVel_F01
-        StartAndCancelLogin()
-        PUstLanguage = PUcoLEnglish
-        Dim f As New AldaVel_F01
-        f.Show()
-        Return f
-    End Function
-
-    Private Shared Sub Calculate(f As AldaVel_F01, glass As String, thickness As String)
-        f.cmbGlassName.SelectedItem = glass
-        f.txtTargetThickness.Text = thickness
-        f.btnCalculation.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub TwoCalculationsAddTwoRowsAndTwoCurvesForTheOutput()
         Using f As AldaVel_F01 = OpenMainWindow()

@@ -44,4 +44,21 @@ Friend Module UI
         AldaVel_M02.Main()
     End Sub
 
+    ''' <summary>
+    ''' Starts the program up to the login (cancelled), then opens a new main window in English.
+    ''' </summary>
+    Public Function OpenMainWindow() As AldaVel_F01
+        StartAndCancelLogin()
+        PUstLanguage = PUcoLEnglish
+        Dim f As New AldaVel_F01
+        f.Show()
+        Return f
+    End Function
+
+    Public Sub Calculate(f As AldaVel_F01, glass As String, thickness As String)
+        f.cmbGlassName.SelectedItem = glass
+        f.txtTargetThickness.Text = thickness
+        f.btnCalculation.PerformClick()
+    End Sub
+
 End Module
