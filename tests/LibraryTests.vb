@@ -10,21 +10,10 @@ Public Class GetConfigTests
 End Class
 
 Public Class SYLANIX_C01Tests
-    Private Shared Function Table(ParamArray transmittance() As Double) As DataTable
-        Dim dt As New DataTable
-        dt.Columns.Add("WaveLength", GetType(Integer))
-        dt.Columns.Add("Transmittance", GetType(Double))
-        dt.Columns.Add("PFactor", GetType(Double))
-        For i As Integer = 0 To transmittance.Length - 1
-            dt.Rows.Add(400 + i * 10, transmittance(i), 0.9)
-        Next
-        Return dt
-    End Function
-
     <Fact>
     Public Sub ConvertThicknessScalesByTheThicknessRatioTruncatesAndZeroesNonPositive()
         Dim ht As New Hashtable From {{"Thickness", 2}, {"TargetThickness", 1},
-                                      {"TransmittanceData", Table(0.81, 0.123456 ^ 2, 0, -0.5)}}
+                                      {"TransmittanceData", CalculateParameterTests.Table(400, 0.81, 410, 0.123456 ^ 2, 420, 0, 430, -0.5)}}
         Dim result As DataTable = New SYLANIX_C01().ConvertThickness(ht)
         Assert.Equal(0.9, CDbl(result.Rows(0)("Transmittance")), 10)
         Assert.Equal(0.1234, CDbl(result.Rows(1)("Transmittance")), 10)
@@ -35,7 +24,9 @@ Public Class SYLANIX_C01Tests
 
     <Fact>
     Public Sub ConvertTransmittanceGivesPercentTimesPFactor()
-        Dim ht As New Hashtable From {{"TransmittanceData", Table(0.5)}}
+        Dim data As DataTable = CalculateParameterTests.Table(400, 0.5)
+        data.Rows(0)("PFactor") = 0.9
+        Dim ht As New Hashtable From {{"TransmittanceData", data}}
         Assert.Equal(45.0, CDbl(New SYLANIX_C01().ConvertTransmittance(ht).Rows(0)("Transmittance")), 10)
     End Sub
 End Class
