@@ -146,6 +146,7 @@ Public Class AldaVel_F01
             dgvResult.Columns(PUcoGLGlassName).HeaderText = lblGlassName.Text
             dgvResult.Columns(PUcoGLTargetThickness).HeaderText = lblTargetThickness.Text
             dgvResult.Columns(PUcoGLThickness).HeaderText = PRF_GetLabel("Thickness", "Reference thickness (mm)")
+            dgvResult.Invalidate()
             PUlsF03Grid(0)(0) = lblGlassName.Text
             PUlsF03Grid(1)(0) = lblTargetThickness.Text
             PUstF03XTitle = PRF_GetLabel("XTitle", "Wavelength (nm)")
