@@ -14,12 +14,19 @@ Public Class CalculateParameterTests
         Return dt
     End Function
 
-    Private Shared Function Calculate(data As DataTable, ParamArray keys() As Object) As Hashtable
+    ''' <summary>
+    ''' The library's input: the table, Mode "1", then the given key/value pairs (a later one wins).
+    ''' </summary>
+    Friend Shared Function Input(data As DataTable, ParamArray keys() As Object) As Hashtable
         Dim ht As New Hashtable From {{"TransmittanceData", data}, {"Mode", "1"}}
         For i As Integer = 0 To keys.Length - 1 Step 2
             ht(keys(i)) = keys(i + 1)
         Next
-        Return New SYLANIX_C02().CalculateParameter(ht)
+        Return ht
+    End Function
+
+    Private Shared Function Calculate(data As DataTable, ParamArray keys() As Object) As Hashtable
+        Return New SYLANIX_C02().CalculateParameter(Input(data, keys))
     End Function
 
     <Fact>
@@ -107,11 +114,9 @@ Public Class ThicknessConversionChartTests
     End Function
 
     Private Shared Function Chart(data As DataTable, type As String, ParamArray keys() As Object) As Hashtable()
-        Dim ht As New Hashtable From {{"TransmittanceData", data}, {"Mode", "1"}, {"ConversionType", type},
-                                      {"TargetThickness", New Double() {1, 2, 3}}}
-        For i As Integer = 0 To keys.Length - 1 Step 2
-            ht(keys(i)) = keys(i + 1)
-        Next
+        Dim ht As Hashtable = CalculateParameterTests.Input(data, keys)
+        ht("ConversionType") = type
+        ht("TargetThickness") = New Double() {1, 2, 3}
         Return New SYLANIX_C03().ThicknessConversionChart(ht)
     End Function
 

@@ -107,8 +107,9 @@ Public Class AldaVel_F01
         Dim cprsLine As New List(Of Double())
         For Each cprsRow As DataRow In cprsData.Rows
             Dim cdblX As Double = CDbl(cprsRow(PUcoBW01WaveLength))
-            cprsY(cdblX) = CDbl(cprsRow(PUcoBW01Transmittance))
-            cprsLine.Add(New Double() {cdblX, CDbl(cprsRow(PUcoBW01Transmittance))})
+            Dim cdblY As Double = CDbl(cprsRow(PUcoBW01Transmittance))
+            cprsY(cdblX) = cdblY
+            cprsLine.Add(New Double() {cdblX, cdblY})
             If Not PUlsF03X.Contains(cdblX) Then PUlsF03X.Add(cdblX)
         Next
         PUlsF03X.Sort()

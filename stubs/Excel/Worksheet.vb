@@ -36,21 +36,20 @@ Public Class Worksheet
     ''' Inserts a row: the cells from that row down, and the names there, move down one row.
     ''' </summary>
     Friend Sub InsertRow(row As Integer)
-        For Each table As IDictionary In New IDictionary() {Values, Formats}
-            Dim moved As New List(Of DictionaryEntry)
-            For Each entry As DictionaryEntry In table
-                If CType(entry.Key, Tuple(Of Integer, Integer)).Item1 >= row Then moved.Add(entry)
-            Next
-            For Each entry As DictionaryEntry In moved
-                table.Remove(entry.Key)
-            Next
-            For Each entry As DictionaryEntry In moved
-                Dim key As Tuple(Of Integer, Integer) = CType(entry.Key, Tuple(Of Integer, Integer))
-                table(Tuple.Create(key.Item1 + 1, key.Item2)) = entry.Value
-            Next
-        Next
+        ShiftDown(Values, row)
+        ShiftDown(Formats, row)
         For Each at As Integer() In Names.Values
             If at(0) >= row Then at(0) += 1
+        Next
+    End Sub
+
+    Private Shared Sub ShiftDown(Of T)(table As Dictionary(Of Tuple(Of Integer, Integer), T), row As Integer)
+        Dim moved As List(Of KeyValuePair(Of Tuple(Of Integer, Integer), T)) = table.Where(Function(cell) cell.Key.Item1 >= row).ToList()
+        For Each cell As KeyValuePair(Of Tuple(Of Integer, Integer), T) In moved
+            table.Remove(cell.Key)
+        Next
+        For Each cell As KeyValuePair(Of Tuple(Of Integer, Integer), T) In moved
+            table(Tuple.Create(cell.Key.Item1 + 1, cell.Key.Item2)) = cell.Value
         Next
     End Sub
 
