@@ -36,8 +36,8 @@ Public Class StartTests
 
         Dim messages As DataTable = New BRINERIX_C02().GetMessage()
         Assert.Empty(messages.Select("ID = ''"))
-        ' the header line is loaded as a message, and its non-numeric Buttons becomes vbNull
-        Assert.Equal(CInt(vbNull), messages.Select("ID = 'ID'")(0)("Buttons"))
+        ' the header line is loaded as a message, and its non-numeric Buttons becomes a null
+        Assert.Equal(DBNull.Value, messages.Select("ID = 'ID'")(0)("Buttons"))
         Assert.Equal(48, messages.Select("ID = 'E001'")(0)("Buttons"))
 
         Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture

@@ -80,7 +80,7 @@ Public Class BRINERIX_C02
                     If IsNumeric(ary_Buff(1)) Then
                         dr("Buttons") = ary_Buff(1)
                     Else
-                        dr("Buttons") = vbNull
+                        dr("Buttons") = DBNull.Value
                     End If
                     dr("JP_Title") = ary_Buff(2)
                     dr("JP_Message") = ary_Buff(3)

@@ -103,7 +103,7 @@ Public Class BRINERIX_C03
                     If IsNumeric(buff) Then
                         dr("Thickness") = buff
                     Else
-                        dr("Thickness") = vbNull
+                        dr("Thickness") = DBNull.Value
                     End If
                     dr("ThicknessConvertType") = ary_Buff(3)
                     dr("WaveLengthRangeType") = ary_Buff(4)
