@@ -48,6 +48,7 @@ Public Class CalculateParameterTests
     <Fact>
     Public Sub LamdaTakesAnExactHitOrTheLowestOfOneRunAndRefusesASecondRun()
         Assert.Equal(410, Calculate(Table(400, 10, 410, 20, 420, 30, 430, 40), "Lamda", 20, "LamdaStart", 400, "LamdaEnd", 430)("Lamda"))
+        Assert.Equal(410, Calculate(Table(400, 10, 410, 20, 420, 30, 430, 40), "Lamda", 20, "LamdaStart", 430, "LamdaEnd", 400)("Lamda"))
         Assert.Equal(410, Calculate(Table(400, 10, 410, 25.2, 420, 25.7, 430, 40), "Lamda", 25, "LamdaStart", 400, "LamdaEnd", 430)("Lamda"))
         Assert.Equal(Integer.MaxValue, Calculate(Table(400, 10, 410, 30, 420, 35, 430, 10), "Lamda", 20, "LamdaStart", 400, "LamdaEnd", 430)("Lamda"))
     End Sub

@@ -167,16 +167,16 @@ Public Class SYLANIX_C02
             Erase intLamdaWork
             Erase dbTransmittanceWork
             boContinue = False
-            ' Each row is paired with the row at the next lower index, whatever the step
-            ' direction. The start row is paired with itself.
+            ' Each row is paired with the row visited before it, in either step direction. The
+            ' start row is paired with itself.
             For intLoopIndex = intStartIndex To intEndIndex Step intStep
                 If intLoopIndex = intStartIndex Then
                     ' 最初のデータの場合、最初のデータの透過率を格納する
                     dbTransmittanceChk = CDbl(dtTransmittance.Rows(intLoopIndex)("Transmittance"))
                     dbWaveLength = dtTransmittance.Rows(intLoopIndex)("WaveLength")
                 Else
-                    dbTransmittanceChk = dtTransmittance.Rows(intLoopIndex - 1)("Transmittance")
-                    dbWaveLength = dtTransmittance.Rows(intLoopIndex - 1)("WaveLength")
+                    dbTransmittanceChk = dtTransmittance.Rows(intLoopIndex - intStep)("Transmittance")
+                    dbWaveLength = dtTransmittance.Rows(intLoopIndex - intStep)("WaveLength")
                 End If
                 If htData("Mode") = "2" Then '%に変換する場合
                     dbTransmittanceLimit = dbTransmittanceChk * 100
