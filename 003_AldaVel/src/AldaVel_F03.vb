@@ -397,7 +397,7 @@ Partial Public Class AldaVel_F03
                 If Not PUlsF03MarkXY.Count.Equals(0) Then
                     cintColor = 0
 
-                    For i As Object = 1 To cprsChart.SeriesCollection.count - 1
+                    For i As Object = 1 To cprsChart.SeriesCollection.count
                         If cintColor.Equals(PUcoColor.Length) Then
                             cintColor = 0
                         End If
@@ -453,7 +453,12 @@ Partial Public Class AldaVel_F03
 
                 Return True
             Catch exp As Exception
-                ' Rethrown so the outer handler shows the message and returns False.
+                ' Excel that failed before it was shown is quit unasked, so that it does not keep
+                ' running unseen. Rethrown so the outer handler shows the message and returns False.
+                If Not cprsBook.Visible Then
+                    cprsBook.DisplayAlerts = False
+                    cprsBook.Quit()
+                End If
                 Throw exp
             Finally
 
@@ -583,8 +588,9 @@ Partial Public Class AldaVel_F03
 
             'ファイルに出力
             cfsWriter = New System.IO.StreamWriter(cprsSfd.FileName, False, System.Text.Encoding.UTF8)
-            cfsWriter.Write(cprsSb.ToString)
-            cfsWriter.Dispose()
+            Using cfsWriter
+                cfsWriter.Write(cprsSb.ToString)
+            End Using
 
             Return True
         Catch exp As Exception

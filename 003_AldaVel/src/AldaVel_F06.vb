@@ -118,6 +118,9 @@ Public Class AldaVel_F06
                 Call AldaVel_M01.PUF_ShowMessage(astMessageID:="E001", astMessage:=ex.Message)
                 txtUserID.Focus()
                 Return
+            Finally
+                ' The entry only checks the sign-in, so it is released whether the bind worked.
+                If Not de Is Nothing Then de.Dispose()
             End Try
 
             ' $>  HKEYCURRENTUSER

@@ -7,6 +7,7 @@
 ''' password.
 ''' </summary>
 Public Class DirectoryEntry
+    Inherits ComponentModel.Component
     Private ReadOnly _path As String
     Private ReadOnly _username As String
     Private ReadOnly _password As String

@@ -14,6 +14,13 @@ Public Class Application
     Public Property DisplayAlerts As Boolean = True
     Public Property WindowState As Integer
 
+    ''' <summary>
+    ''' Ends Excel: its workbooks are closed unsaved.
+    ''' </summary>
+    Public Sub Quit()
+        Workbooks.Books.Clear()
+    End Sub
+
     Private _visible As Boolean
     Public Property Visible As Boolean
         Get
