@@ -55,11 +55,13 @@ Public Class AldaVel_F01
     Private Sub mnuOutput_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOutput.Click
         frm03 = New AldaVel_F03
         frm03.ShowDialog(Me)
+        frm03.Dispose()
     End Sub
 
     Private Sub mnuVersionInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVersionInfo.Click
         frm05 = New AldaVel_F05
         frm05.ShowDialog(Me)
+        frm05.Dispose()
     End Sub
 
     Private Sub mnuLanguage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuJapanese.Click, mnuEnglish.Click, mnuGerman.Click
