@@ -47,7 +47,7 @@ Public Class SYLANIX_C01
                     ' linearly with thickness. For example, 0.81 at thickness 2 becomes 0.81 ^ 0.5
                     ' = 0.9 at thickness 1.
                     dbCoefficient = dbTargetThickness / dbThickness
-                    dbTransmittance = CType((dtTransmittance.Rows(intIndex)("Transmittance")) ^ dbCoefficient, Double)
+                    dbTransmittance = dtTransmittance.Rows(intIndex)("Transmittance") ^ dbCoefficient
                 End If
                 ' A NaN result fails the > 0 test and is stored as 0.
                 If IsNumeric(dbTransmittance) AndAlso dbTransmittance > 0 Then
@@ -70,7 +70,6 @@ Public Class SYLANIX_C01
         Dim dtResult As New DataTable
         Dim intIndex As Integer
         Dim dbTransmittance As Double
-        Dim htResult As New Hashtable
         Try
             dtTransmittance = CType(htData("TransmittanceData"), DataTable)
             With dtResult

@@ -8,8 +8,8 @@ Imports MathNet.Numerics.Statistics
 ''' </summary>
 Public Class SYLANIX_C02
     ''' <summary>
-    ''' Marks "not found" for indexes and lookups. A genuine result of exactly -999 cannot be told
-    ''' apart from it.
+    ''' Marks "not found" for indexes and lookups, and a Mired value that cannot be calculated. A
+    ''' genuine result of exactly -999 cannot be told apart from it.
     ''' </summary>
     Private Const coErrorCode As Integer = -999
 
@@ -18,7 +18,7 @@ Public Class SYLANIX_C02
     ''' </summary>
     Public Function CalculateParameter(htData As Hashtable) As Hashtable
         Dim intLamda As Integer
-        Dim dbWaveLength As Double
+        Dim dbValue As Double
         Dim dtResult As DataTable
         Dim htResult As New Hashtable
         ' Each parameter is computed only when its trigger key is in htData. A missing key leaves
@@ -36,38 +36,38 @@ Public Class SYLANIX_C02
             End If
 
             If htData.ContainsKey("T") Then ' 目標波長での透過率
-                dbWaveLength = PRFGetTargetWavelength(htData)
-                If dbWaveLength = coErrorCode Then
+                dbValue = PRFGetTargetWavelength(htData)
+                If dbValue = coErrorCode Then
                     htResult.Add("T", Nothing)
                 Else
-                    htResult.Add("T", dbWaveLength)
+                    htResult.Add("T", dbValue)
                 End If
             End If
 
             If htData.ContainsKey("TMaxStart") Then ' 最大透過率
-                dbWaveLength = PRFGetTMax(htData)
-                If dbWaveLength = coErrorCode Then
+                dbValue = PRFGetTMax(htData)
+                If dbValue = coErrorCode Then
                     htResult.Add("TMax", Nothing)
                 Else
-                    htResult.Add("TMax", dbWaveLength)
+                    htResult.Add("TMax", dbValue)
                 End If
             End If
 
             If htData.ContainsKey("TMinStart") Then ' 最小透過率
-                dbWaveLength = PRFGetTMin(htData)
-                If dbWaveLength = coErrorCode Then
+                dbValue = PRFGetTMin(htData)
+                If dbValue = coErrorCode Then
                     htResult.Add("TMin", Nothing)
                 Else
-                    htResult.Add("TMin", dbWaveLength)
+                    htResult.Add("TMin", dbValue)
                 End If
             End If
 
             If htData.ContainsKey("TavStart") Then ' 平均透過率
-                dbWaveLength = PRFGetTav(htData)
-                If dbWaveLength = coErrorCode Then
+                dbValue = PRFGetTav(htData)
+                If dbValue = coErrorCode Then
                     htResult.Add("Tav", Nothing)
                 Else
-                    htResult.Add("Tav", dbWaveLength)
+                    htResult.Add("Tav", dbValue)
                 End If
             End If
 
@@ -87,11 +87,11 @@ Public Class SYLANIX_C02
             End If
 
             If htData.ContainsKey("ODStart") Then ' 遮光性
-                dbWaveLength = PRFGetOD(htData)
-                If dbWaveLength = coErrorCode Then
+                dbValue = PRFGetOD(htData)
+                If dbValue = coErrorCode Then
                     htResult.Add("OD", Nothing)
                 Else
-                    htResult.Add("OD", dbWaveLength)
+                    htResult.Add("OD", dbValue)
                 End If
             End If
 
@@ -126,7 +126,6 @@ Public Class SYLANIX_C02
     ''' order.
     ''' </summary>
     Private Function PRFGetLamda(htData As Hashtable) As Integer
-        Dim objMCaseBC01 As New SYLANIX_C01
         Dim dtTransmittance As DataTable
         Dim dbLamda As Double
         Dim dbLamdaStart As Double
@@ -232,13 +231,12 @@ Public Class SYLANIX_C02
             ' Otherwise the lowest stored transmittance wins, and the middle one is taken when
             ' several are equal.
             dbTransmittanceMin = dbTransmittanceWork.Min
-            intCommonWavelengthIndex = PRFGetWebLengthIndex(dbTransmittanceWork, dbTransmittanceMin, False, False)
+            intCommonWavelengthIndex = PRFGetWaveLengthIndex(dbTransmittanceWork, dbTransmittanceMin, False, False)
             Return intLamdaWork(intCommonWavelengthIndex)
 
         Catch ex As Exception
             Throw New Exception("PRFGetLamda" & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.StackTrace)
         Finally
-            objMCaseBC01 = Nothing
             dtTransmittance = Nothing
         End Try
 
@@ -288,11 +286,11 @@ Public Class SYLANIX_C02
             '   透過率分解能
             intStartIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TMaxStart")))
             If intStartIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             intEndIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TMaxEnd")))
             If intEndIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             If Not intStartIndex > intEndIndex Then '開始階数が終了階数より大きくない
                 intStep = 1
@@ -308,9 +306,9 @@ Public Class SYLANIX_C02
                 intCnt += 1
             Next
             dbTMax = dbWork.Max
-            intIndex = PRFGetWebLengthIndex(dbWork, dbTMax, False, False)
+            intIndex = PRFGetWaveLengthIndex(dbWork, dbTMax, False, False)
             If intIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             Return dbTMax
 
@@ -345,11 +343,11 @@ Public Class SYLANIX_C02
             '   透過率分解能
             intStartIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TMinStart")))
             If intStartIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             intEndIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TMinEnd")))
             If intEndIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             If Not intStartIndex > intEndIndex Then '開始階数が終了階数より大きくない
                 intStep = 1
@@ -366,9 +364,9 @@ Public Class SYLANIX_C02
             Next
 
             dbTmin = dbWork.Min
-            intIndex = PRFGetWebLengthIndex(dbWork, dbTmin, False, False)
+            intIndex = PRFGetWaveLengthIndex(dbWork, dbTmin, False, False)
             If intIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             Return dbTmin
 
@@ -402,11 +400,11 @@ Public Class SYLANIX_C02
             '   透過率分解能
             intStartIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TavStart")))
             If intStartIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             intEndIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("TavEnd")))
             If intEndIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             If Not intStartIndex > intEndIndex Then '開始階数が終了階数より大きくない
                 intStep = 1
@@ -443,7 +441,7 @@ Public Class SYLANIX_C02
         Dim objMCaseBC01 As New SYLANIX_C01
         Dim dtTransmittance As DataTable
         Dim intLoopIndex As Integer
-        Dim intLawWorkW() As Integer
+        Dim intWaveLengthWork() As Integer
         Dim dbWork() As Double
         Dim intLamdaWID As Integer
         Dim intLamdaTID As Integer
@@ -469,13 +467,13 @@ Public Class SYLANIX_C02
                 .Columns.Add("AverageTH", Type.GetType("System.Double"))
             End With
 
-            ReDim intLawWorkW(dtTransmittance.Rows.Count - 1)
+            ReDim intWaveLengthWork(dtTransmittance.Rows.Count - 1)
             ReDim dbWork(dtTransmittance.Rows.Count - 1)
             boIsLow = False
 
             '波長取得　遮光性確認用
             For intLoopIndex = 0 To dtTransmittance.Rows.Count - 1
-                intLawWorkW(intLoopIndex) = CInt(dtTransmittance.Rows(intLoopIndex)("WaveLength"))
+                intWaveLengthWork(intLoopIndex) = CInt(dtTransmittance.Rows(intLoopIndex)("WaveLength"))
                 ' Mode "1" data is compared as already in percent. Mode "2" data was rescaled by
                 ' ConvertTransmittance, which also multiplies by PFactor.
                 dbDiff = dtTransmittance.Rows(intLoopIndex)("Transmittance") - 5
@@ -486,7 +484,7 @@ Public Class SYLANIX_C02
             If Not boIsLow Then Return Nothing
             dbTemp = dbWork.Min
             ' Ties in the distance resolve to the middle matching row.
-            intLamdaWID = PRFGetWebLengthIndex(dbWork, dbTemp, False, False)
+            intLamdaWID = PRFGetWaveLengthIndex(dbWork, dbTemp, False, False)
             If intLamdaWID = coErrorCode Then Return Nothing
             boIsLow = False
             For intLoopIndex = 0 To dtTransmittance.Rows.Count - 1
@@ -496,7 +494,7 @@ Public Class SYLANIX_C02
             Next
             If Not boIsLow Then Return Nothing
             dbTemp = dbWork.Min
-            intTemp = PRFGetWebLengthIndex(dbWork, dbTemp, False, False)
+            intTemp = PRFGetWaveLengthIndex(dbWork, dbTemp, False, False)
             If intTemp = coErrorCode Then Return Nothing
             ' If no row has wavelength 800, intLamdaTID keeps its default of 0 and the average
             ' starts from the first row.
@@ -525,8 +523,8 @@ Public Class SYLANIX_C02
             With dtResult.Rows(0)
                 ' For example, 5 reached at 600 and 72 at 640 give LamdaW 40 and LamdaT 620.
                 ' LamdaW is negative when the 72 row has the smaller wavelength.
-                .Item("LamdaW") = intLawWorkW(intTemp) - intLawWorkW(intLamdaWID)
-                .Item("LamdaT") = (intLawWorkW(intTemp) + intLawWorkW(intLamdaWID)) / 2
+                .Item("LamdaW") = intWaveLengthWork(intTemp) - intWaveLengthWork(intLamdaWID)
+                .Item("LamdaT") = (intWaveLengthWork(intTemp) + intWaveLengthWork(intLamdaWID)) / 2
                 .Item("AverageTH") = dbAverageTH
             End With
             Return dtResult
@@ -568,11 +566,11 @@ Public Class SYLANIX_C02
             '   遮光性レンジ
             intStartIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("ODStart")))
             If intStartIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             intEndIndex = PRFGetTransmittanceIndex(dtTransmittance, CDbl(htData("ODEnd")))
             If intEndIndex = coErrorCode Then
-                Return -999
+                Return coErrorCode
             End If
             If Not intStartIndex > intEndIndex Then '開始階数が終了階数より大きくない
                 intStep = 1
@@ -655,11 +653,11 @@ Public Class SYLANIX_C02
             If dbAverageMRw(2) <= 0 Then boError = True
 
             If boError Then
-                dbAverageMRR = -999
+                dbAverageMRR = coErrorCode
             Else
                 'Vの透過率平均を求める
                 If ((dbAverageMRw(0) + dbAverageMRw(1) + dbAverageMRw(2)) / 3) <= 0 Then  '平均透過率が０もしくはマイナスである場合
-                    dbAverageMRR = -999
+                    dbAverageMRR = coErrorCode
                 Else
                     dbAverageMRR = dbAverageMRw.Average
                 End If
@@ -675,26 +673,26 @@ Public Class SYLANIX_C02
             If dbAverageMRv(2) <= 0 Then boError = True
 
             If boError Then
-                dbAverageMRL = -999
+                dbAverageMRL = coErrorCode
             Else
                 'Vの透過率平均を求める
                 If ((dbAverageMRv(0) + dbAverageMRv(1) + dbAverageMRv(2)) / 3) <= 0 Then  '平均透過率が０もしくはマイナスである場合
-                    dbAverageMRL = -999
+                    dbAverageMRL = coErrorCode
                 Else
                     dbAverageMRL = dbAverageMRv.Average
                 End If
             End If
 
             'RRもしくはLLが計算不可の場合
-            If dbAverageMRR = -999 OrElse dbAverageMRL = -999 Then
-                dbResultR = -999
+            If dbAverageMRR = coErrorCode OrElse dbAverageMRL = coErrorCode Then
+                dbResultR = coErrorCode
             Else
                 'マイクレードを求める
                 dbResultR = 22.1 * (Math.Log10(dbAverageMRR) / Math.Log10(10) - Math.Log10(dbAverageMRL) / Math.Log10(10))
                 dbResultR = Abs(dbResultR * 10)
                 'マイクレードチェック
                 If PRFCheckMired(dbResultR) = False Then
-                    dbResultR = -999
+                    dbResultR = coErrorCode
                 End If
             End If
 
@@ -710,26 +708,26 @@ Public Class SYLANIX_C02
             If dbAverageMRv(2) <= 0 Then boError = True
 
             If boError Then
-                dbAverageMRL = -999
+                dbAverageMRL = coErrorCode
             Else
                 'Cの透過率平均を求める
                 If (dbAverageMRv(0) + dbAverageMRv(1) + dbAverageMRv(2)) / 3 <= 0 Then  '平均透過率が０もしくはマイナスである場合
-                    dbAverageMRL = -999
+                    dbAverageMRL = coErrorCode
                 Else
                     dbAverageMRL = dbAverageMRv.Average
                 End If
             End If
 
             'RRもしくはLLが計算不可の場合
-            If dbAverageMRR = -999 OrElse dbAverageMRL = -999 Then
-                dbResultL = -999
+            If dbAverageMRR = coErrorCode OrElse dbAverageMRL = coErrorCode Then
+                dbResultL = coErrorCode
             Else
                 'マイクレードを求める
                 dbResultL = 61.6 * ((Math.Log10(dbAverageMRR) / Math.Log10(10)) - (Math.Log10(dbAverageMRL) / Math.Log10(10)))
                 dbResultL = Math.Abs(dbResultL * 10)
                 'マイクレードチェック
                 If PRFCheckMired(dbResultL) = False Then
-                    dbResultL = -999
+                    dbResultL = coErrorCode
                 End If
             End If
             ' Failed values are stored here as -999, not as Nothing.
@@ -750,14 +748,14 @@ Public Class SYLANIX_C02
 #End Region
 
     ''' <summary>
-    ''' Returns the transmittance of the first row whose WaveLength equals dbWebLength exactly, or
+    ''' Returns the transmittance of the first row whose WaveLength equals dbWaveLength exactly, or
     ''' -999 when no row matches.
     ''' </summary>
-    Private Function PRFGetTransmittance(dtTransmittance As DataTable, dbWebLength As Double) As Double
+    Private Function PRFGetTransmittance(dtTransmittance As DataTable, dbWaveLength As Double) As Double
         Dim intIndex As Integer
-        Dim dbReturn As Double = -999
+        Dim dbReturn As Double = coErrorCode
         For intIndex = 0 To dtTransmittance.Rows.Count - 1
-            If dtTransmittance.Rows(intIndex)("WaveLength") = dbWebLength Then
+            If dtTransmittance.Rows(intIndex)("WaveLength") = dbWaveLength Then
                 dbReturn = dtTransmittance.Rows(intIndex)("Transmittance")
                 Exit For
             End If
@@ -769,11 +767,11 @@ Public Class SYLANIX_C02
     ''' Returns the index of the first row with that exact wavelength, or coErrorCode. Any later
     ''' duplicates are ignored.
     ''' </summary>
-    Private Function PRFGetTransmittanceIndex(dtTransmittance As DataTable, dbWebLength As Double) As Integer
+    Private Function PRFGetTransmittanceIndex(dtTransmittance As DataTable, dbWaveLength As Double) As Integer
         Dim intIndex As Integer
         Dim intReturn As Integer = coErrorCode
         For intIndex = 0 To dtTransmittance.Rows.Count - 1
-            If dtTransmittance.Rows(intIndex)("WaveLength") = dbWebLength Then
+            If dtTransmittance.Rows(intIndex)("WaveLength") = dbWaveLength Then
                 intReturn = intIndex
                 Exit For
             End If
@@ -782,9 +780,9 @@ Public Class SYLANIX_C02
     End Function
 
     ''' <summary>
-    ''' Returns an index of dbTargeValue in dbData. Every caller here passes False for both flags.
+    ''' Returns an index of dbTargetValue in dbData. Every caller here passes False for both flags.
     ''' </summary>
-    Private Function PRFGetWebLengthIndex(dbData() As Double, dbTargeValue As Double, boMultiCheck As Boolean, boMultiError As Boolean) As Integer
+    Private Function PRFGetWaveLengthIndex(dbData() As Double, dbTargetValue As Double, boMultiCheck As Boolean, boMultiError As Boolean) As Integer
         Dim intLoopIndex As Integer
         Dim intStartIndex As Integer = -1
         Dim intEndIndex As Integer
@@ -795,7 +793,7 @@ Public Class SYLANIX_C02
 
         If boMultiCheck Then
             For intLoopIndex = 0 To dbData.Count - 1
-                If dbData(intLoopIndex) = dbTargeValue Then
+                If dbData(intLoopIndex) = dbTargetValue Then
                     If intStartIndex < 0 Then
                         intStartIndex = intLoopIndex
                         intEndIndex = intLoopIndex
@@ -820,7 +818,7 @@ Public Class SYLANIX_C02
             End If
         Else
             For intLoopIndex = 0 To dbData.Count - 1
-                If dbData(intLoopIndex) = dbTargeValue Then
+                If dbData(intLoopIndex) = dbTargetValue Then
                     intCnt += 1
                     ReDim Preserve intAry(intCnt - 1)
                     intAry(intCnt - 1) = intLoopIndex
