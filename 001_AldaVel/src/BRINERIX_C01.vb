@@ -1,7 +1,5 @@
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
-Imports System.Text
-Imports AldaVel.HCOSIMSC01_C01
 
 ''' <summary>
 ''' Builds the label table from an embedded UTF-16 tab-separated resource named in AldaVel.config.
@@ -28,7 +26,7 @@ Public Class BRINERIX_C01
 
             'exeファイルのパスを取得
             str_FullPath = _
-                My.Application.Info.DirectoryPath.ToString _
+                My.Application.Info.DirectoryPath _
                 & "\AldaVel.config"
             '表示ラベルファイル
             str_Section = "/MasterFile/Label"

@@ -1,7 +1,5 @@
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
-Imports System.Text
-Imports AldaVel.HCOSIMSC01_C01
 
 ''' <summary>
 ''' Builds the message table from an embedded UTF-16 tab-separated resource whose name is read from
@@ -29,7 +27,7 @@ Public Class BRINERIX_C02
 
             'exeファイルのパスを取得
             str_FullPath = _
-                My.Application.Info.DirectoryPath.ToString _
+                My.Application.Info.DirectoryPath _
                 & "\AldaVel.config"
             '表示メッセージファイル
             str_Section = "/MasterFile/Message"

@@ -1,8 +1,6 @@
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
-Imports System.Text
 Imports System.Globalization
-Imports AldaVel.HCOSIMSC01_C01
 
 ''' <summary>
 ''' Builds the glass master table from an embedded Shift_JIS comma-separated resource whose name is
@@ -34,7 +32,7 @@ Public Class BRINERIX_C03
 
             'exeファイルのパスを取得
             str_FullPath = _
-                My.Application.Info.DirectoryPath.ToString _
+                My.Application.Info.DirectoryPath _
                 & "\AldaVel.config"
             'ガラスマスタファイル
             str_Section = "/MasterFile/GlassMaster"

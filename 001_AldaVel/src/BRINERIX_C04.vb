@@ -23,7 +23,7 @@ Public Class BRINERIX_C04
 
         '定義ファイルより透過率マスタファイルパスを取得する
         str_FilePath = "AldaVel." + ixvilioSimSC01_C01.GetConfig( _
-            My.Application.Info.DirectoryPath.ToString & "\AldaVel.config", "/MasterFile/TransmittanceSingle")
+            My.Application.Info.DirectoryPath & "\AldaVel.config", "/MasterFile/TransmittanceSingle")
 
         With dt.Columns
             .Add("GlassName", System.Type.GetType("System.String"))
