@@ -100,13 +100,6 @@ Partial Public Class AldaVel_F03
                 lblOutputType.Text = "OutputType"
             End If
 
-            cprsDataRow = PUdtLabel.Select("ScreenID = 'OutputFormat' AND ControlID = 'OutputType'")
-            If cprsDataRow.Length > 0 Then
-                lblOutputType.Text = cprsDataRow(0).Item(PUstLanguage).ToString
-            Else
-                lblOutputType.Text = "OutputType"
-            End If
-
             cprsDataRow = PUdtLabel.Select("ScreenID = 'OutputFormat' AND ControlID = 'OutputExcel'")
             If cprsDataRow.Length > 0 Then
                 rdbOutputExcel.Text = cprsDataRow(0).Item(PUstLanguage).ToString
@@ -163,10 +156,10 @@ Partial Public Class AldaVel_F03
         '   変数定義
         '-----------------------------
         Dim cprsValue(PUlsF03X.Count - 1, PUlsF03Y.Count) As Double
-        Dim cobjWriteCellGr As Object
-        Dim cobjWriteCellVa As Object
-        Dim cobjBooksEx As Object
-        Dim cobjBookEx As Object
+        Dim cobjValueSheet As Object
+        Dim cobjNewBook As Object
+        Dim cobjBooks As Object
+        Dim cobjTemplateBook As Object
         Dim cprsTitleRange As Object
         Dim cprsRange As Object
         Dim cprsRange1 As Object
@@ -174,8 +167,8 @@ Partial Public Class AldaVel_F03
         Dim cprsRange3 As Object
         Dim cprsChart As Object
         Dim cintColor As Integer
-        Dim cother As Object
-        Dim cprsBook As Object
+        Dim cprsWorkRange As Object
+        Dim cobjExcel As Object
         Dim cprsPointInValueList As New List(Of PointInValueTable)
 
         '-----------------------------
@@ -214,48 +207,47 @@ Partial Public Class AldaVel_F03
             Next
 
             'エクセル作成
-            cprsBook = Nothing
-            ' Late-bound Excel automation, so every Excel object here is typed as Object. cprsBook
-            ' holds the application object.
-            cprsBook = CreateObject("Excel.Application")
-            cobjBooksEx = Nothing
-            cobjBookEx = Nothing
-            cobjWriteCellVa = Nothing
-            cobjWriteCellGr = Nothing
+            cobjExcel = Nothing
+            ' Late-bound Excel automation, so every Excel object here is typed as Object.
+            cobjExcel = CreateObject("Excel.Application")
+            cobjBooks = Nothing
+            cobjTemplateBook = Nothing
+            cobjNewBook = Nothing
+            cobjValueSheet = Nothing
             Try
                 'テンプレート.Excelを開きます
-                cobjBookEx = cprsBook.Workbooks.Open(Filename:=My.Application.Info.DirectoryPath + "\" + PUstExcelFileName, [ReadOnly]:=True)
+                cobjTemplateBook = cobjExcel.Workbooks.Open(Filename:=My.Application.Info.DirectoryPath + "\" + PUstExcelFileName, [ReadOnly]:=True)
 
-                cobjBooksEx = cprsBook.Workbooks
+                cobjBooks = cobjExcel.Workbooks
 
                 '新しいブック作成
-                cobjWriteCellVa = cobjBooksEx.Add()
+                cobjNewBook = cobjBooks.Add()
 
                 'テンプレート.Excelの中のGraphシートをコピーします
-                cobjBookEx.Sheets("Graph").Move(Before:=cobjWriteCellVa.Worksheets("Sheet1"))
+                cobjTemplateBook.Sheets("Graph").Move(Before:=cobjNewBook.Worksheets("Sheet1"))
                 ' Both sheets are moved before Sheet1, which leaves them in the order Graph,
                 ' Value. Sheet1 can only be deleted after this, because a workbook must keep at
                 ' least one sheet. The new workbook must have a sheet named "Sheet1".
-                cobjBookEx.Sheets("Value").Move(Before:=cobjWriteCellVa.Worksheets("Sheet1"))
+                cobjTemplateBook.Sheets("Value").Move(Before:=cobjNewBook.Worksheets("Sheet1"))
 
                 'Book1のデフォルトのSheet1を削除します
-                cobjWriteCellVa.Sheets("Sheet1").Delete()
+                cobjNewBook.Sheets("Sheet1").Delete()
 
                 'Book1のデータ書き込み
-                cobjWriteCellGr = cobjWriteCellVa.Worksheets("Value")
-                cprsBook.CutCopyMode = 1
+                cobjValueSheet = cobjNewBook.Worksheets("Value")
+                cobjExcel.CutCopyMode = 1
 
                 ' One insertion per settings row is made at the template's named range before
                 ' anything is written, so cells and names after it move to make room for the
                 ' settings block.
                 For i = 0 To PUlsF03Grid.Count - 1
                     '挿入
-                    cobjWriteCellGr.Range("ColumnNextToStart").Insert()
+                    cobjValueSheet.Range("ColumnNextToStart").Insert()
                 Next
 
                 'データ出力
                 cprsRange = Nothing
-                cprsRange = cobjWriteCellGr.Range("InformationStart")
+                cprsRange = cobjValueSheet.Range("InformationStart")
                 For i = 0 To PUlsF03Grid.Count - 1
                     cprsRange.Offset(i, 0).Value = PUlsF03Grid(i)(0)
                     For j = 1 To PUlsF03Grid(i).Count - 1
@@ -270,7 +262,7 @@ Partial Public Class AldaVel_F03
                         ElseIf i > 1 Then
                             cprsRange1.NumberFormatLocal = MakeFormatString(PUstNumberDecimalPlace)
                         Else
-                            cprsRange1.NumberFormatLocal = MakeFormatString(2)
+                            cprsRange1.NumberFormatLocal = MakeFormatString(PUcoThicknessDecimals)
                         End If
 
                         If Not (PUlsF03Grid(i)(j) Is Nothing) AndAlso Not PUlsF03Grid(i)(j).Equals("") Then
@@ -281,8 +273,8 @@ Partial Public Class AldaVel_F03
 
                             If i > 1 Then
                                 If IsNumeric(PUlsF03Grid(i)(j)) Then
-                                    Dim cldbGrid As Decimal = CType(PUlsF03Grid(i)(j), Decimal)
-                                    If cldbGrid - System.Math.Floor(cldbGrid) = 0 Then
+                                    Dim cdecGrid As Decimal = CType(PUlsF03Grid(i)(j), Decimal)
+                                    If cdecGrid - System.Math.Floor(cdecGrid) = 0 Then
                                         cprsRange1.NumberFormatLocal = MakeFormatString(0)
                                     End If
                                 End If
@@ -297,24 +289,24 @@ Partial Public Class AldaVel_F03
 
                 'タイトル書き込み
                 cprsTitleRange = Nothing
-                cprsTitleRange = cobjWriteCellGr.Range("HeaderStart").Offset(0, 0)
+                cprsTitleRange = cobjValueSheet.Range("HeaderStart").Offset(0, 0)
                 cprsTitleRange.Value = PUstF03XTitle
                 For j As Integer = 0 To PUlsF03Y.Count - 1
-                    cother = Nothing
-                    cother = cobjWriteCellGr.Range("HeaderStart").Offset(0, j + 1)
-                    cother.Value = PUstF03YTitle
+                    cprsWorkRange = Nothing
+                    cprsWorkRange = cobjValueSheet.Range("HeaderStart").Offset(0, j + 1)
+                    cprsWorkRange.Value = PUstF03YTitle
                 Next
 
                 'データ書込
                 cprsRange1 = Nothing
                 cprsRange2 = Nothing
                 cprsRange3 = Nothing
-                cprsRange1 = cobjWriteCellGr.Range("ValueStart")
+                cprsRange1 = cobjValueSheet.Range("ValueStart")
                 ' Bottom-right corner of the value block. For example, with ValueStart at row 5,
                 ' column 1, three X values and two curves, the array is 3 x 3 and the corner is
                 ' row 7, column 3.
-                cprsRange2 = cobjWriteCellGr.Cells(cprsRange1.Row + cprsValue.GetLength(0) - 1, cprsRange1.Column + cprsValue.GetLength(1) - 1)
-                cprsRange3 = cobjWriteCellGr.Range(cprsRange1, cprsRange2)
+                cprsRange2 = cobjValueSheet.Cells(cprsRange1.Row + cprsValue.GetLength(0) - 1, cprsRange1.Column + cprsValue.GetLength(1) - 1)
+                cprsRange3 = cobjValueSheet.Range(cprsRange1, cprsRange2)
 
                 cprsRange3.Value = cprsValue
 
@@ -325,18 +317,18 @@ Partial Public Class AldaVel_F03
                 Next
 
                 'オートフィット
-                cobjWriteCellGr.Range(cobjWriteCellGr.Cells(1, 1), cobjWriteCellGr.Cells(1, PUlsF03Y.Count + 1)).EntireColumn.AutoFit()
+                cobjValueSheet.Range(cobjValueSheet.Cells(1, 1), cobjValueSheet.Cells(1, PUlsF03Y.Count + 1)).EntireColumn.AutoFit()
 
                 '数値書式の設定
-                cother = Nothing
+                cprsWorkRange = Nothing
                 ' Only the curve columns get the decimal format. The X column keeps the template's
                 ' format.
-                cother = cobjWriteCellGr.Range(cprsRange1.Offset(0, 1), cprsRange2)
-                cother.NumberFormatLocal = MakeFormatString(PUstNumberDecimalPlace)
+                cprsWorkRange = cobjValueSheet.Range(cprsRange1.Offset(0, 1), cprsRange2)
+                cprsWorkRange.NumberFormatLocal = MakeFormatString(PUstNumberDecimalPlace)
 
                 'ワークシート'Graph'の取得
                 cprsChart = Nothing
-                cprsChart = cobjWriteCellVa.Charts("Graph")
+                cprsChart = cobjNewBook.Charts("Graph")
 
                 'グラフのデータとXY範囲を設定
                 cintColor = 0
@@ -443,72 +435,72 @@ Partial Public Class AldaVel_F03
                 cprsChart.Select()
                 cprsChart.Deselect()
                 cprsChart.HasTitle = False
-                cobjWriteCellGr.Select()
+                cobjValueSheet.Select()
 
                 ' Excel is left running and visible with the new workbook. The Finally block only
                 ' releases the COM references and does not close Excel.
-                cprsBook.WindowState = -4137 'xlMaximized
-                cprsBook.Visible = True
-                AppActivate(cobjWriteCellVa.Name)
+                cobjExcel.WindowState = -4137 'xlMaximized
+                cobjExcel.Visible = True
+                AppActivate(cobjNewBook.Name)
 
                 Return True
             Catch exp As Exception
                 ' Excel that failed before it was shown is quit unasked, so that it does not keep
                 ' running unseen. Rethrown so the outer handler shows the message and returns False.
-                If Not cprsBook.Visible Then
-                    cprsBook.DisplayAlerts = False
-                    cprsBook.Quit()
+                If Not cobjExcel.Visible Then
+                    cobjExcel.DisplayAlerts = False
+                    cobjExcel.Quit()
                 End If
                 Throw exp
             Finally
 
                 ' Alerts are turned off only while each reference is released, then turned back
                 ' on.
-                If Not cobjWriteCellVa Is Nothing Then
+                If Not cobjNewBook Is Nothing Then
                     'メッセージボックスを表示しない
-                    cprsBook.DisplayAlerts = False
+                    cobjExcel.DisplayAlerts = False
                     'Book1(コピー先)を解放
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjWriteCellVa)
-                    cobjWriteCellVa = Nothing
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjNewBook)
+                    cobjNewBook = Nothing
                     'メッセージボックスを表示する
-                    cprsBook.DisplayAlerts = True
+                    cobjExcel.DisplayAlerts = True
                 End If
 
-                If Not cobjBooksEx Is Nothing Then
+                If Not cobjBooks Is Nothing Then
                     'メッセージボックスを表示しない
-                    cprsBook.DisplayAlerts = False
+                    cobjExcel.DisplayAlerts = False
                     '本番シート(開いたブック)を解放
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjBooksEx)
-                    cobjBooksEx = Nothing
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjBooks)
+                    cobjBooks = Nothing
                     'メッセージボックスを表示する
-                    cprsBook.DisplayAlerts = True
+                    cobjExcel.DisplayAlerts = True
                 End If
 
-                If Not cobjBookEx Is Nothing Then
+                If Not cobjTemplateBook Is Nothing Then
                     'メッセージボックスを表示しない
-                    cprsBook.DisplayAlerts = False
+                    cobjExcel.DisplayAlerts = False
                     '本番シート(開いたブック)を解放
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjBookEx)
-                    cobjBookEx = Nothing
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjTemplateBook)
+                    cobjTemplateBook = Nothing
                     'メッセージボックスを表示する
-                    cprsBook.DisplayAlerts = True
+                    cobjExcel.DisplayAlerts = True
                 End If
 
-                If Not cobjWriteCellGr Is Nothing Then
+                If Not cobjValueSheet Is Nothing Then
                     'メッセージボックスを表示しない
-                    cprsBook.DisplayAlerts = False
+                    cobjExcel.DisplayAlerts = False
                     'ブックを解放
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjWriteCellGr)
-                    cobjWriteCellGr = Nothing
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjValueSheet)
+                    cobjValueSheet = Nothing
                     'メッセージボックスを表示する
-                    cprsBook.DisplayAlerts = True
+                    cobjExcel.DisplayAlerts = True
                 End If
 
-                If Not cprsBook Is Nothing Then
+                If Not cobjExcel Is Nothing Then
                     'ブックを解放
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cprsBook)
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(cobjExcel)
                     'Excelアプリケーションを解放
-                    cprsBook = Nothing
+                    cobjExcel = Nothing
                 End If
             End Try
         Catch exp As Exception

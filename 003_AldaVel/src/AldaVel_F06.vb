@@ -5,7 +5,7 @@ Public Class AldaVel_F06
 
     ''' <summary>
     ''' ==========================================================================================
-    '''     【処 理 名】:HCOUVMENU_F01_Load
+    '''     【処 理 名】:AldaVel_F06_Load
     '''     【処理説明】:LOADイベント
     '''     【  返り値】:N/A
     '''     【      備考】:
@@ -14,8 +14,7 @@ Public Class AldaVel_F06
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub HCOUVMENU_F01_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim comm_c01 As New HCOSIMSC01_C01   '共通関数
+    Private Sub AldaVel_F06_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             'コントロール初期表示
             Dim ArrayRows() As DataRow
@@ -57,17 +56,15 @@ Public Class AldaVel_F06
             Dim regkeyAldaVel As Microsoft.Win32.RegistryKey
             ' OpenSubKey returns Nothing before the first successful login, so the ID box stays
             ' empty.
-            regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\AldaVel")
+            regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(AldaVel_M01.PUcoRegistryKey)
             If regkeyAldaVel IsNot Nothing Then
                 'ユーザー情報
-                txtUserID.Text = CType(regkeyAldaVel.GetValue("UserID"), String)
+                txtUserID.Text = CType(regkeyAldaVel.GetValue(AldaVel_M01.PUcoRegistryUserID), String)
                 regkeyAldaVel.Close()
             End If
         Catch ex As Exception
             '例外をログ出力
             Call AldaVel_M01.PUF_ShowMessage(astMessageID:="E001", astMessage:=ex.Message)
-        Finally
-            comm_c01 = Nothing
         End Try
     End Sub
 
@@ -129,8 +126,8 @@ Public Class AldaVel_F06
             Dim regkeyAldaVel As Microsoft.Win32.RegistryKey
             ' The ID is saved only after the bind succeeds, so a failed login never replaces the
             ' remembered ID.
-            regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\AldaVel")
-            regkeyAldaVel.SetValue("UserID", txtUserID.Text)
+            regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AldaVel_M01.PUcoRegistryKey)
+            regkeyAldaVel.SetValue(AldaVel_M01.PUcoRegistryUserID, txtUserID.Text)
             regkeyAldaVel.Close()
 
             ' Success is reported only through PUboLogin; closing the form does not set it.
@@ -218,8 +215,8 @@ Public Class AldaVel_F06
     ''' </summary>
     Private Sub SetUserIDRegstry()
         Dim regkeyAldaVel As Microsoft.Win32.RegistryKey
-        regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\AldaVel")
-        regkeyAldaVel.SetValue("UserID", txtUserID.Text)
+        regkeyAldaVel = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AldaVel_M01.PUcoRegistryKey)
+        regkeyAldaVel.SetValue(AldaVel_M01.PUcoRegistryUserID, txtUserID.Text)
         regkeyAldaVel.Close()
     End Sub
 End Class
