@@ -34,10 +34,10 @@ Public Class OutputTests
         Return out.ToString()
     End Function
 
-    Private Shared Function SaveAs(path As String) As Action(Of Form)
+    Private Shared Function SaveAs(path As String, Optional button As String = "Save") As Action(Of Form)
         Return Sub(dialog)
                    dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = path
-                   dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                   dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
                End Sub
     End Function
 
@@ -72,8 +72,7 @@ Public Class OutputTests
             Export(f, False,
                    Sub(dialog)
                        wait = {frm04.Text, frm04.lblMsg.Text}
-                       dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = path
-                       dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                       SaveAs(path, "Cancel")(dialog)
                    End Sub)
         End Using
         Assert.False(IO.File.Exists(path))
